@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Linq
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -27,3 +28,44 @@ Module Harness
         Return obj.GetType().GetProperty(strName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(obj)
     End Function
 End Module
+
+''' <summary>
+''' Answers the modal dialogs that the code under test opens, as a user would: a file dialog gets
+''' the next queued file name and its OK button (Cancel when none is left), a message box is
+''' closed and its text kept.
+''' </summary>
+Friend Class DialogAnswerer
+    Implements IDisposable
+
+    Private WithEvents m_tmrAnswer As New Timer With {.Interval = 100, .Enabled = True}
+    Friend ReadOnly FileNames As New Queue(Of String)
+    Friend ReadOnly Messages As New List(Of String)
+
+    Public Sub New(ParamArray strFileNames() As String)
+        For Each strFile As String In strFileNames
+            FileNames.Enqueue(strFile)
+        Next
+    End Sub
+
+    Private Sub m_tmrAnswer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_tmrAnswer.Tick
+        For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
+            Select Case frm.GetType().Name
+                Case "MessageBoxForm"
+                    Messages.Add(CStr(frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)))
+                    frm.Close()
+                Case "DialogForm"
+                    Dim controls As List(Of Control) = frm.Controls.Cast(Of Control).ToList()
+                    If FileNames.Count = 0 Then
+                        controls.OfType(Of Button).First(Function(b) b.Text = "Cancel").PerformClick()
+                    Else
+                        controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = FileNames.Dequeue()
+                        controls.OfType(Of Button).First(Function(b) b.Text = "Open" Or b.Text = "Save").PerformClick()
+                    End If
+            End Select
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_tmrAnswer.Dispose()
+    End Sub
+End Class
