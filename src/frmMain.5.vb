@@ -32,12 +32,13 @@ Partial Public Class frmMain
         obVersion = Nothing
 
         'Set start directory
-        If Len(CurDir()) > 3 Then m_strStartDir = CurDir() & "\" Else m_strStartDir = CurDir()
+        If Len(CurDir()) > 3 Then m_strStartDir = CurDir() & Path.DirectorySeparatorChar Else m_strStartDir = CurDir()
 
         'Make a cache if needed
-        m_strCache = m_strStartDir & "Cache\"
-        ' The start directory always ends in a backslash: a drive root such as "C:\" (three
-        ' characters) already has one, and any longer path gets one added.
+        m_strCache = m_strStartDir & "Cache" & Path.DirectorySeparatorChar
+        ' The start directory always ends in the platform's directory separator (a backslash on
+        ' Windows): a drive root such as "C:\" (three characters) already has one, and any longer
+        ' path gets one added.
         If Directory.Exists(m_strCache) = False Then Directory.CreateDirectory(m_strCache)
 
         'Set default data

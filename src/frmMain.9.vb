@@ -353,7 +353,7 @@ Partial Public Class frmMain
         ' Shell execute opens the .kml with whatever program the system links to that extension.
         psiGE.UseShellExecute = True
         ' Mono's shell execute can't open a document, so on Unix the desktop's opener gets the file.
-        If Environment.OSVersion.Platform = PlatformID.Unix Then psiGE = New ProcessStartInfo("xdg-open", """" & strFile.Replace("\", "/") & """") With {.UseShellExecute = False}
+        If Environment.OSVersion.Platform = PlatformID.Unix Then psiGE = New ProcessStartInfo("xdg-open", """" & strFile & """") With {.UseShellExecute = False}
         Process.Start(psiGE)
     End Sub
 
@@ -649,7 +649,7 @@ Partial Public Class frmMain
 
             strFile = m_strStartDir & "UserGuide.pdf"
             If IO.File.Exists(strFile) Then
-                If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start(New ProcessStartInfo("xdg-open", """" & strFile.Replace("\", "/") & """") With {.UseShellExecute = False}) Else Process.Start(strFile)
+                If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start(New ProcessStartInfo("xdg-open", """" & strFile & """") With {.UseShellExecute = False}) Else Process.Start(strFile)
             Else
                 MessageBox.Show("Unable to find User's Guide " & strFile & ".", m_strTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If

@@ -201,8 +201,9 @@ Public Class C1FlexGrid
         AddHandler m_cboEditor.SelectionChangeCommitted, Sub() FinishEditing(True)
         AddHandler m_cboEditor.KeyDown, AddressOf Editor_KeyDown
         AddHandler m_btnCell.Click, AddressOf CellButton_Click
-        m_cols.Count = 1
-        m_rows.Count = 1
+        ' A new grid has 10 columns and 50 rows, the first of each fixed.
+        m_cols.Count = 10
+        m_rows.Count = 50
     End Sub
 
 #Region " Data and selection "
