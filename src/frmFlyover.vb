@@ -198,6 +198,7 @@ Public Class frmFlyover
             ' Position 1 is the start of the first segment. Step 0 makes the first tick reset the
             ' Static distances.
             m_intStep = 0
+            tmrFlyover.Interval = CInt(nudRefresh.Value * 1000)
             tmrFlyover.Enabled = True
 
         Catch objEx As Exception
@@ -226,6 +227,7 @@ Public Class frmFlyover
         Me.Width = 312
 
         'Start timer again
+        tmrFlyover.Interval = CInt(nudRefresh.Value * 1000)
         tmrFlyover.Enabled = True
 
     End Sub
