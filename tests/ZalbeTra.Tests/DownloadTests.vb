@@ -1,0 +1,53 @@
+Imports System.Linq
+
+Public Class DownloadTests
+    <Fact>
+    Public Sub DownloadStitchesTilesSavesTheImageAndCachesTheTiles()
+        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TerraServer.exe") & """ 8642") With {
+            .UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim calls As New List(Of String)
+        Using server As Process = Process.Start(psi)
+            AddHandler server.OutputDataReceived, Sub(s, e)
+                                                      If e.Data IsNot Nothing Then SyncLock calls : calls.Add(e.Data) : End SyncLock
+                                                  End Sub
+            server.BeginOutputReadLine()
+            Threading.Thread.Sleep(1500)
+            Dim strJpg As String = Path.Combine(WorkDir, "download.jpg")
+            File.Delete(strJpg)
+            Try
+                Using frm = OpenMain(), dlg As New DialogAnswerer(strJpg)
+                    For Each strTile In Directory.GetFiles(Path.Combine(WorkDir, "Cache"), "*.jpg")
+                        File.Delete(strTile)
+                    Next
+                    frm.txtImageWest.Text = "-100" : frm.txtImageEast.Text = "-99.96"
+                    frm.txtImageSouth.Text = "40" : frm.txtImageNorth.Text = "40.03"
+                    frm.cboScale.SelectedIndex = 4
+                    CallPrivate(frm, "DownloadImage")
+                    Assert.Empty(dlg.Messages)
+                    Assert.Equal(strJpg, frm.txtImageFile.Text)
+                    ' About 3.4 km by 3.3 km at 16 m a pixel.
+                    Using img = Drawing.Image.FromFile(strJpg)
+                        Assert.InRange(img.Width, 205, 220)
+                        Assert.InRange(img.Height, 200, 215)
+                    End Using
+                    Dim intTiles As Integer = Directory.GetFiles(Path.Combine(WorkDir, "Cache"), "T1-S4-Z14-*.jpg").Length
+                    Assert.InRange(intTiles, 4, 9)
+                    SyncLock calls
+                        Assert.Equal(intTiles, calls.Where(Function(c) c.StartsWith("GetTile")).Count())
+                        calls.Clear()
+                    End SyncLock
+                    dlg.FileNames.Enqueue(strJpg)
+                    File.Delete(strJpg)
+                    CallPrivate(frm, "DownloadImage")
+                    Assert.True(File.Exists(strJpg))
+                    Threading.Thread.Sleep(200)
+                    SyncLock calls
+                        Assert.Equal({"GetAreaFromPt answered"}, calls)
+                    End SyncLock
+                End Using
+            Finally
+                server.Kill()
+            End Try
+        End Using
+    End Sub
+End Class
