@@ -175,7 +175,7 @@ Public Class C1FlexGrid
     Private ReadOnly m_rows As RowCollection
     Private ReadOnly m_cols As ColumnCollection
     Private m_styles As New CellStyleCollection("")
-    Private m_intRow, m_intCol, m_intRowSel, m_intColSel As Integer
+    Private m_intRow As Integer = 1, m_intCol As Integer = 1, m_intRowSel As Integer = 1, m_intColSel As Integer = 1
     Private m_blnRedraw As Boolean = True
     Private m_blnPainting As Boolean
     Private m_blnDragging As Boolean

@@ -3,7 +3,13 @@ Imports System.Linq
 Public Class DownloadTests
     <Fact>
     Public Sub DownloadStitchesTilesSavesTheImageAndCachesTheTiles()
-        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TerraServer.exe") & """ 8642") With {
+        ' The stand-in server listens on a free port, and the service address setting points there.
+        Dim free As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        free.Start()
+        Dim intPort As Integer = CType(free.LocalEndpoint, Net.IPEndPoint).Port
+        free.Stop()
+        ZalbeTra.My.MySettings.Default("ZalbeTra_com_terraserver_usa_TerraService") = "http://127.0.0.1:" & intPort & "/TerraService.asmx"
+        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TerraServer.exe") & """ " & intPort) With {
             .UseShellExecute = False, .RedirectStandardOutput = True}
         Dim calls As New List(Of String)
         Using server As Process = Process.Start(psi)
