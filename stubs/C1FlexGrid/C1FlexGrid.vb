@@ -694,7 +694,7 @@ Public Class C1FlexGrid
         Dim rect As Rectangle = CellBounds(m_intEditRow, m_intEditCol)
         m_txtEditor.Bounds = Rectangle.Inflate(rect, -2, -2)
         m_cboEditor.Bounds = rect
-        m_btnCell.Bounds = New Rectangle(rect.Right - rect.Height, rect.Top, rect.Height, rect.Height)
+        m_btnCell.Bounds = New Rectangle(rect.Right - 22, rect.Top, 22, rect.Height)
     End Sub
 
     ''' <summary>Closes the editor, keeping its text in the cell when blnKeep is set.</summary>
