@@ -43,6 +43,8 @@ Module TerraServer
             End Try
             Dim bytes() As Byte = Text.Encoding.UTF8.GetBytes("<?xml version=""1.0"" encoding=""utf-8""?><soap:Envelope xmlns:soap=""" & SoapNamespace & """><soap:Body>" & strBody & "</soap:Body></soap:Envelope>")
             ctx.Response.ContentType = "text/xml; charset=utf-8"
+            ctx.Response.ContentLength64 = bytes.Length
+            ctx.Response.KeepAlive = False
             ctx.Response.OutputStream.Write(bytes, 0, bytes.Length)
             ctx.Response.Close()
         Loop

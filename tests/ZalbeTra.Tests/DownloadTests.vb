@@ -17,7 +17,11 @@ Public Class DownloadTests
                                                       If e.Data IsNot Nothing Then SyncLock calls : calls.Add(e.Data) : End SyncLock
                                                   End Sub
             server.BeginOutputReadLine()
-            Threading.Thread.Sleep(1500)
+            Dim watch As Stopwatch = Stopwatch.StartNew()
+            While calls.Count = 0 And watch.ElapsedMilliseconds < 15000
+                Threading.Thread.Sleep(100)
+            End While
+            SyncLock calls : calls.Clear() : End SyncLock
             Dim strJpg As String = Path.Combine(WorkDir, "download.jpg")
             File.Delete(strJpg)
             Try

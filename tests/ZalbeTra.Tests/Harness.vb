@@ -48,7 +48,7 @@ Friend Class DialogAnswerer
     End Sub
 
     Private Sub m_tmrAnswer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_tmrAnswer.Tick
-        For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
+        For Each frm As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).ToList()
             Select Case frm.GetType().Name
                 Case "MessageBoxForm"
                     Messages.Add(CStr(frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)))
