@@ -40,6 +40,7 @@ Friend Class DialogAnswerer
     Private WithEvents m_tmrAnswer As New Timer With {.Interval = 100, .Enabled = True}
     Friend ReadOnly FileNames As New Queue(Of String)
     Friend ReadOnly Messages As New List(Of String)
+    Private ReadOnly m_intTicks As New Dictionary(Of Form, Integer)
 
     Public Sub New(ParamArray strFileNames() As String)
         For Each strFile As String In strFileNames
@@ -54,6 +55,11 @@ Friend Class DialogAnswerer
                     Messages.Add(CStr(frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)))
                     frm.Close()
                 Case "DialogForm"
+                    ' Mono's file dialog makes thumbnails of the folder's images on another thread,
+                    ' and an answer given while it does so can deadlock; a user takes longer.
+                    m_intTicks(frm) = If(m_intTicks.ContainsKey(frm), m_intTicks(frm), 0) + 1
+                    If m_intTicks(frm) < 10 Then Continue For
+                    m_intTicks.Remove(frm)
                     Dim controls As List(Of Control) = frm.Controls.Cast(Of Control).ToList()
                     If FileNames.Count = 0 Then
                         controls.OfType(Of Button).First(Function(b) b.Text = "Cancel").PerformClick()
