@@ -541,9 +541,17 @@ Public Class C1FlexGrid
             If intIndex < m_vScroll.Value Then m_vScroll.Value = intIndex
             If intIndex >= m_vScroll.Value + m_vScroll.LargeChange Then m_vScroll.Value = Math.Min(m_vScroll.Maximum, intIndex - m_vScroll.LargeChange + 1)
             If intCol >= 1 And intCol - 1 < m_hScroll.Value Then m_hScroll.Value = intCol - 1
-            While intCol >= 1 AndAlso m_hScroll.Value < intCol - 1 AndAlso CellBounds(intRow, intCol).Right > DataArea.Width
-                m_hScroll.Value += 1
-            End While
+            If intCol >= 1 And intCol < m_cols.Count Then
+                ' The right edge of the cell's column, from the fixed column across the scrolled ones.
+                Dim intRight As Integer = m_cols.Items(0).Width
+                For j As Integer = m_hScroll.Value + 1 To intCol
+                    intRight += m_cols.Items(j).Width
+                Next
+                While m_hScroll.Value < intCol - 1 And intRight > DataArea.Width
+                    intRight -= m_cols.Items(m_hScroll.Value + 1).Width
+                    m_hScroll.Value += 1
+                End While
+            End If
         End If
         Repaint()
     End Sub
