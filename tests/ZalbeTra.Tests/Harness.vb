@@ -5,11 +5,10 @@ Imports System.Linq
 
 ''' <summary>Starts the program's forms in a scratch folder and reaches their private members.</summary>
 Module Harness
-    Friend ReadOnly WorkDir As String = Path.Combine(Path.GetTempPath(), "zalbetra-tests")
+    Friend ReadOnly WorkDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "zalbetra-tests")).FullName
 
     ''' <summary>frmMain as Module1.Main opens it, its Load run, in a scratch start directory.</summary>
     Friend Function OpenMain() As ZalbeTra.frmMain
-        Directory.CreateDirectory(WorkDir)
         ChDir(WorkDir)
         Dim frm As New ZalbeTra.frmMain()
         frm.Show()
