@@ -418,8 +418,7 @@ Public Class Contour
         Dim blnWithinRadius As Boolean
         Dim dblGriddedData(,,) As Double
 
-        ' Any exception ends gridding early. The array is returned as filled so far, or as Nothing
-        ' if the error came before it was allocated.
+        ' Any exception ends gridding and goes on to the caller.
         Try
             ' Columns 1 to N hold the points, with row 1 for x, row 2 for y and row 3 for z. Index
             ' 0 of both dimensions is not read. At least one point is needed.
@@ -514,6 +513,7 @@ Public Class Contour
             Next lngJ
 
         Catch ex As Exception
+            Throw
         End Try
 
         'return data
@@ -1907,8 +1907,8 @@ NextColumn:
 
         'create coordinates child node
         For intPoint = intPoints To 1 Step -1
-            'format coordinates for export with level elevation
-            strCoordinates = strCoordinates + CSng(dblCoords(1, intPoint)).ToString + "," + CSng(dblCoords(2, intPoint)).ToString + "," + m_sngElevation.ToString + " "
+            'format coordinates for export with level elevation, with a point as the decimal separator
+            strCoordinates = strCoordinates + CSng(dblCoords(1, intPoint)).ToString(CultureInfo.InvariantCulture) + "," + CSng(dblCoords(2, intPoint)).ToString(CultureInfo.InvariantCulture) + "," + m_sngElevation.ToString(CultureInfo.InvariantCulture) + " "
             ContourXMin = Math.Min(ContourXMin, dblCoords(1, intPoint))
             ContourXMax = Math.Max(ContourXMax, dblCoords(1, intPoint))
             ContourYMin = Math.Min(ContourYMin, dblCoords(2, intPoint))
@@ -1967,8 +1967,8 @@ NextColumn:
 
         ReDim sngLevels(intLevels)
 
-        'create linear range of values
-        sngIncrement = (sngMaxLevelValue - sngMinLevelValue) / (intLevels - 1)
+        'create linear range of values; a single level takes the minimum
+        If intLevels > 1 Then sngIncrement = (sngMaxLevelValue - sngMinLevelValue) / (intLevels - 1)
         For intCount = 1 To intLevels
             sngLevels(intCount) = sngMinLevelValue + (intCount - 1) * sngIncrement
         Next intCount
@@ -2003,7 +2003,7 @@ NextColumn:
 
         'fill array with max range
         If intLevels = 1 Then
-            clrColors(intLevel) = ContourColorMin
+            clrColors(1) = ContourColorMin
         Else
             For intLevel = 1 To intLevels
                 For intIndex = 1 To 3

@@ -123,12 +123,13 @@ Public Class DataFile
             dblYMin = CDbl(Mid(strHeader, 5, 3))
             sngDegree = CSng(Mid(strHeader, 5, 3))
             dblLatHemisphere = Mid(strHeader, 12, 1)
-            ' Only a "W" at position 12 makes the starting value negative.
+            ' A "W" at position 12 or an "S" at position 20 makes that starting value negative.
             If dblLatHemisphere = "W" Then dblYMin = -dblYMin : sngDegree = -sngDegree
 
             dblXMin = CDbl(Mid(strHeader, 13, 3))
             sngDistMin = CSng(Mid(strHeader, 13, 3))
             strLongHemisphere = Mid(strHeader, 20, 1)
+            If strLongHemisphere = "S" Then dblXMin = -dblXMin : sngDistMin = -sngDistMin
 
             ' A header field of 0030 gives 3, so each step adds 3/3600 of a degree.
             intLongInterval = CInt(CInt(Mid(strHeader, 21, 4)) / 10)
@@ -246,6 +247,7 @@ Public Class DataFile
 
                 intHeaderlines = 1
                 intColumns = 2
+                intMaxPointsPerColumn = 2
                 strStringSelect = " "
                 blHeader = False
                 ReDim DataColumns(2)
@@ -357,12 +359,12 @@ Public Class DataFile
             Do While srStreamReader.Peek() <> -1
 
                 intLineNumber += 1
-                ' The delimiter is fixed from the first pass and passed explicitly, so repeated
-                ' spaces are not collapsed here.
+                ' The delimiter is fixed from the first pass and passed explicitly.
                 arrLine = GetArray(srStreamReader.ReadLine, strStringSelect)
 
                 ' --- Test, ob der erste Datensatz die header selbst sind (typisch bln) --
-                If blHeader And intLineNumber = 1 And intHeaderlines > 0 Then
+                ' A first line with fewer fields than the data rows, such as a title, is no header.
+                If blHeader And intLineNumber = 1 And intHeaderlines > 0 And UBound(arrLine) + 1 >= intColumns Then
                     For intZaehler = 1 To intColumns
                         strData1(intZaehler, 0) = arrLine(intZaehler - 1).Trim
                     Next intZaehler
@@ -472,8 +474,8 @@ Public Class DataFile
     End Function
 
     ''' <summary>
-    ''' An explicit delimiter uses only its first character, with no trimming or space collapsing,
-    ''' so each extra space yields an empty field.
+    ''' An explicit delimiter uses only its first character. Only a space delimiter, given or
+    ''' guessed, trims the line and collapses runs of spaces.
     ''' </summary>
     Public Function GetArray(strLine As String, Optional strDelimiter As String = "") As String()
         ' --------------------------------------------------------------------------------
@@ -519,6 +521,8 @@ Public Class DataFile
         Else
             ' delimiter given as parameter. Set the separator to the first character
             charSeparator = CChar(strDelimiter)
+            ' A space delimiter trims the line and collapses runs of spaces, as a guessed one does.
+            If charSeparator = " "c Then strLine = String.Join(" ", strLine.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries))
         End If
         ' start by extracting the easy case
         If strLine.IndexOf(charQuote) < 0 Then

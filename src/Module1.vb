@@ -56,7 +56,7 @@ Module Module1
         End If
 
         Dim strData As String
-        strData = " "
+        strData = ""
 
         ' Cells in a row are joined by tabs and rows by newlines, with no trailing separator.
         For i = intLastRow To intTempRow
@@ -64,7 +64,7 @@ Module Module1
                 If Not IsNothing(grd.GetData(i, j)) Then
                     strData = strData & grd.GetData(i, j).ToString
                 Else
-                    strData = strData & vbNewLine
+                    strData = strData & String.Empty
                 End If
 
                 If j < intTempCol Then
@@ -126,14 +126,14 @@ Module Module1
         End If
 
         Dim strData As String
-        strData = " "
+        strData = ""
 
         For i = intLastRow To intTempRow
             For j = intLastCol To intTempCol
                 If Not IsNothing(grd.GetData(i, j)) Then
                     strData = strData & grd.GetData(i, j).ToString
                 Else
-                    strData = strData & vbNewLine
+                    strData = strData & String.Empty
                 End If
 
                 If j < intTempCol Then
@@ -218,9 +218,9 @@ Module Module1
         grd.Clip = strTransfer
 
         ' mblnSingleCell is set by the last GridCut or GridCopy, not by this paste's target. When
-        ' it is True, every cell in the target range is overwritten with the whole filtered
-        ' clipboard text.
-        If mblnSingleCell Then
+        ' it is True and the clipboard still holds a single cell (no tab or line break), every
+        ' cell in the target range is overwritten with that cell's text.
+        If mblnSingleCell And InStr(strTransfer, vbTab) = 0 And InStr(strTransfer, vbCr) = 0 Then
             For i = intLastRow To intTempRow
                 For j = intLastCol To intTempCol
                     grd.SetData(i, j, strTransfer)

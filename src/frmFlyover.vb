@@ -58,7 +58,8 @@ Public Class frmFlyover
         'By default, the longitude, latitude, and altitude columns are the first, second, and third data columns, respectively.
         cboLongitude.SelectedIndex = 0
         cboLatitude.SelectedIndex = 1
-        cboAltitude.SelectedIndex = 2
+        ' With only two data columns the altitude defaults to the last one.
+        cboAltitude.SelectedIndex = Math.Min(2, cboAltitude.Items.Count - 1)
 
         'Fill speed options
         cboSpeed.Items.Add("knots")
@@ -169,8 +170,8 @@ Public Class frmFlyover
             'Change cursor to default values
             Call CursorDefault()
 
-            'Quit function if there are no valid observations
-            If intObsCount = 0 Then
+            'Quit function if there are fewer than two valid observations, as a flyover needs a line
+            If intObsCount < 2 Then
                 MessageBox.Show("No data to plot.", MainForm.m_strTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
@@ -421,7 +422,8 @@ Public Class frmFlyover
             m_objGE.setView(m_objViewInfo, 1, 1)
 
             'Show current status
-            dblTotalDistance = m_intStep * dblIntervalDistance
+            ' The first tick shows the start point, so the distance counts the ticks after it.
+            dblTotalDistance = (m_intStep - 1) * dblIntervalDistance
 
             'Convert distance into the most relevant unit
             Select Case cboSpeed.SelectedIndex
@@ -449,8 +451,9 @@ Public Class frmFlyover
             'Check whether last datapoint was reached yet
             If blnComplete = True Then
                 ' Goes through the Stop handler so the buttons, panel and form width return to the
-                ' idle layout.
+                ' idle layout. There is nothing left to resume, so Resume stays off.
                 cmdStop.PerformClick()
+                cmdResume.Enabled = False
                 Exit Sub
             End If
 

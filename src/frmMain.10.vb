@@ -421,7 +421,9 @@ Partial Public Class frmMain
 
 				'Load the image file.
 				txtImageFile.Text = strFName
-				' Bitmap.FromFile keeps the file open while the image is in use.
+				' Bitmap.FromFile keeps the file open while the image is in use, so the previous
+				' image is released first.
+				If Not IsNothing(picImage.Image) Then picImage.Image.Dispose()
 				picImage.Image = Bitmap.FromFile(strFName)
 			End If
 		End With

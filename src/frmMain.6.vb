@@ -153,9 +153,10 @@ Partial Public Class frmMain
                         If chkEquation.Checked And IsNumeric(strVal) Then
 
                             'Evaluate equation
-                            strVal2 = strEquation.Replace("X", strVal)
+                            strVal2 = strEquation.Replace("X", "(" & strVal & ")")
                             ' Every X in the upper-cased equation is replaced by the raw value
-                            ' text, so with a value of 5, "x*2+x" becomes "5*2+5". This only runs
+                            ' text in parentheses, so with a value of -5, "x^2+x" becomes
+                            ' "(-5)^2+(-5)". This only runs
                             ' when the value is numeric, so non-numeric values pass through
                             ' unchanged.
                             strVal = mcCalc.evaluate(strVal2).ToString
@@ -164,7 +165,7 @@ Partial Public Class frmMain
 
                         'Skip point if data <= ignore value
                         blnSkip = False
-                        If chkDataIgnore.Checked And IsNumeric(strVal) Then
+                        If chkDataIgnore.Checked Then
                             If IsNumeric(strVal) Then
                                 If CSng(strVal) <= dblIgnore Then
                                     blnSkip = True
@@ -334,7 +335,7 @@ Partial Public Class frmMain
                     "IconStyle")
                 ' The scale box is a percentage, so 150 gives a scale of 1.5.
                 CreateElement(xmlDoc, xmlNodIconStyle, "scale", _
-                    Convert.ToSingle(nudPostIconScale.Value / 100).ToString)
+                    Convert.ToSingle(nudPostIconScale.Value / 100).ToString(CultureInfo.InvariantCulture))
 
                 'Href
                 xmlNodIcon = CreateNode(xmlDoc, xmlNodIconStyle, "Icon")
@@ -396,15 +397,15 @@ Partial Public Class frmMain
                 'Coordinates
                 If blnVariation Then
 
-                    'Include hi-lo variation in Z coordinate
+                    'Include hi-lo variation in Z coordinate, with a point as the decimal separator
                     CreateElement(xmlDoc, xmlNodPoint, "coordinates", _
-                        aryData(1, intRow) & "," & aryData(2, intRow) & "," & _
-                        aryData(3, intRow))
+                        CDbl(aryData(1, intRow)).ToString(CultureInfo.InvariantCulture) & "," & CDbl(aryData(2, intRow)).ToString(CultureInfo.InvariantCulture) & "," & _
+                        CDbl(aryData(3, intRow)).ToString(CultureInfo.InvariantCulture))
                 Else
 
                     'Include single Z coordinate
                     CreateElement(xmlDoc, xmlNodPoint, "coordinates", _
-                        aryData(1, intRow) & "," & aryData(2, intRow) & "," & _
+                        CDbl(aryData(1, intRow)).ToString(CultureInfo.InvariantCulture) & "," & CDbl(aryData(2, intRow)).ToString(CultureInfo.InvariantCulture) & "," & _
                         strHeight)
 
                 End If
@@ -412,9 +413,9 @@ Partial Public Class frmMain
 
             'LookAt node
             xmlNodLookAt = CreateNode(xmlDoc, xmlNodFolder, "LookAt")
-            CreateElement(xmlDoc, xmlNodLookAt, "longitude", sngGridCenterX.ToString)
-            CreateElement(xmlDoc, xmlNodLookAt, "latitude", sngGridCenterY.ToString)
-            CreateElement(xmlDoc, xmlNodLookAt, "range", sngGridDistance.ToString)
+            CreateElement(xmlDoc, xmlNodLookAt, "longitude", sngGridCenterX.ToString(CultureInfo.InvariantCulture))
+            CreateElement(xmlDoc, xmlNodLookAt, "latitude", sngGridCenterY.ToString(CultureInfo.InvariantCulture))
+            CreateElement(xmlDoc, xmlNodLookAt, "range", sngGridDistance.ToString(CultureInfo.InvariantCulture))
             CreateElement(xmlDoc, xmlNodLookAt, "tilt", "0")
             CreateElement(xmlDoc, xmlNodLookAt, "heading", "0")
 
@@ -606,7 +607,7 @@ Partial Public Class frmMain
                         If chkEquation.Checked Then
 
                             'Evaluate equation
-                            strVal2 = strEquation.Replace("X", dblVal.ToString)
+                            strVal2 = strEquation.Replace("X", "(" & dblVal.ToString & ")")
                             ' Unlike the post map, the equation is applied to the parsed number
                             ' and its result is kept as a Double.
                             dblVal = mcCalc.evaluate(strVal2)
@@ -906,9 +907,9 @@ Partial Public Class frmMain
 
             'LookAt node
             xmlNodeLook = CreateNode(xmlDoc, xmlNodeFolder, "LookAt")
-            CreateElement(xmlDoc, xmlNodeLook, "longitude", sngGridCenterX.ToString)
-            CreateElement(xmlDoc, xmlNodeLook, "latitude", sngGridCenterY.ToString)
-            CreateElement(xmlDoc, xmlNodeLook, "range", sngGridDistance.ToString)
+            CreateElement(xmlDoc, xmlNodeLook, "longitude", sngGridCenterX.ToString(CultureInfo.InvariantCulture))
+            CreateElement(xmlDoc, xmlNodeLook, "latitude", sngGridCenterY.ToString(CultureInfo.InvariantCulture))
+            CreateElement(xmlDoc, xmlNodeLook, "range", sngGridDistance.ToString(CultureInfo.InvariantCulture))
             CreateElement(xmlDoc, xmlNodeLook, "tilt", "0")
             CreateElement(xmlDoc, xmlNodeLook, "heading", "0")
 

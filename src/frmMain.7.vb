@@ -128,7 +128,7 @@ Partial Public Class frmMain
 
                         'if specified, evaluate equation and reassign variables
                         If chkEquation.Checked Then
-                            strDataValue3Equation = strEquation.Replace("X", dblDataValue3.ToString)
+                            strDataValue3Equation = strEquation.Replace("X", "(" & dblDataValue3.ToString & ")")
                             dblDataValue3Equation = cCalc.evaluate(strDataValue3Equation)
                             dblDataValue3 = dblDataValue3Equation
                         End If
@@ -236,12 +236,12 @@ Partial Public Class frmMain
             For row = 1 To intRecordsPresent
                 If blnIsTrajectoryZ Then
                     ' In Z mode each vertex takes its altitude from the data, and the altitude
-                    ' field is not used.
-                    strCoordinates += dblData(1, row).ToString & "," & dblData(2, row).ToString & "," & dblData(3, row).ToString & " "
+                    ' field is not used. KML numbers take a point as the decimal separator.
+                    strCoordinates += dblData(1, row).ToString(CultureInfo.InvariantCulture) & "," & dblData(2, row).ToString(CultureInfo.InvariantCulture) & "," & dblData(3, row).ToString(CultureInfo.InvariantCulture) & " "
                 Else
                     ' Without Z every vertex shares one altitude, which is "0" when the line is
                     ' clamped.
-                    strCoordinates += dblData(1, row).ToString & "," & dblData(2, row).ToString & "," & strAltitude & " "
+                    strCoordinates += dblData(1, row).ToString(CultureInfo.InvariantCulture) & "," & dblData(2, row).ToString(CultureInfo.InvariantCulture) & "," & strAltitude & " "
                 End If
             Next
             ' Removes the trailing space so the coordinate list ends on a value.
@@ -275,9 +275,9 @@ Partial Public Class frmMain
             ' The LookAt sits inside the Folder, so opening the folder moves the view to the data
             ' centre looking straight down.
             nodeTrajectoryLookAt = CreateNode(docKml, nodeKml, "LookAt")
-            CreateElement(docKml, nodeTrajectoryLookAt, "longitude", dblPlotLonCenter.ToString)
-            CreateElement(docKml, nodeTrajectoryLookAt, "latitude", dblPlotLatCenter.ToString)
-            CreateElement(docKml, nodeTrajectoryLookAt, "range", dblPlotZRange.ToString)
+            CreateElement(docKml, nodeTrajectoryLookAt, "longitude", dblPlotLonCenter.ToString(CultureInfo.InvariantCulture))
+            CreateElement(docKml, nodeTrajectoryLookAt, "latitude", dblPlotLatCenter.ToString(CultureInfo.InvariantCulture))
+            CreateElement(docKml, nodeTrajectoryLookAt, "range", dblPlotZRange.ToString(CultureInfo.InvariantCulture))
             CreateElement(docKml, nodeTrajectoryLookAt, "tilt", "0")
             CreateElement(docKml, nodeTrajectoryLookAt, "heading", "0")
 
@@ -295,6 +295,8 @@ Partial Public Class frmMain
         Catch ex As Exception
             ' Any failure while reading, evaluating or writing ends here with the exception
             ' message, and no plot is produced.
+            sbpStatus.Text = ""
+            CursorDefault()
             MessageBox.Show("Error creating plot." & vbCrLf & vbCrLf & ex.Message, m_strTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
@@ -459,12 +461,12 @@ Partial Public Class frmMain
 
                         'if specified, evaluate equation and reassign variables
                         If chkEquation.Checked Then
-                            strDataValue3Equation = strEquation.Replace("X", dblDataValue3.ToString)
+                            strDataValue3Equation = strEquation.Replace("X", "(" & dblDataValue3.ToString & ")")
                             dblDataValue3Equation = cCalc.evaluate(strDataValue3Equation)
                             dblDataValue3 = dblDataValue3Equation
 
                             If blnSymbolsVaryZ Then
-                                strDataValue4Equation = strEquation.Replace("X", dblDataValue4.ToString)
+                                strDataValue4Equation = strEquation.Replace("X", "(" & dblDataValue4.ToString & ")")
                                 dblDataValue4Equation = cCalc.evaluate(strDataValue4Equation)
                                 dblDataValue4 = dblDataValue4Equation
                             End If
@@ -487,7 +489,7 @@ Partial Public Class frmMain
                             If intDataLabelColumn = 0 Then
                                 strValueArray(intRecordsPresent) = dblDataValue3.ToString("0.00E+00")
                             Else
-                                strValueArray(intRecordsPresent) = .GetData(row, intDataLabelColumn).ToString.Trim
+                                strValueArray(intRecordsPresent) = Convert.ToString(.GetData(row, intDataLabelColumn)).Trim
                             End If
 
                             'set maxima and minima
@@ -614,7 +616,8 @@ Partial Public Class frmMain
                     CreateElement(docKml, nodePoly, "color", strGradientColor)
                 Else
                     'color at the value's position in its range
-                    clrGradientColor = GetGradientColor(clrSymbolColorMinimum, clrSymbolColorMaximum, ((dblDataValue4 - dblDataValue2Minimum) / (dblDataValue2Maximum - dblDataValue2Minimum)))
+                    ' When every colour value is the same, each symbol takes the maximum colour.
+                    clrGradientColor = GetGradientColor(clrSymbolColorMinimum, clrSymbolColorMaximum, If(dblDataValue2Maximum > dblDataValue2Minimum, (dblDataValue4 - dblDataValue2Minimum) / (dblDataValue2Maximum - dblDataValue2Minimum), 1))
                     strGradientColor = HexColor(clrGradientColor, nudOpacity.Value / 100)
                     CreateElement(docKml, nodePoly, "color", strGradientColor)
                 End If
@@ -625,8 +628,8 @@ Partial Public Class frmMain
                 ' Symbol size scales linearly with the value's place in its range. For example,
                 ' with sizes 1 to 5 and values from 10 to 20, a value of 15 gives 0.5 * (5 - 1) +
                 ' 1 = 3. The smallest value always gets the minimum size and the largest always
-                ' gets the maximum.
-                sngSymbolSize = (dblDataValue3 - dblDataValue1Minimum) / (dblDataValue1Maximum - dblDataValue1Minimum) * (sngSymbolSizeMaximum - sngSymbolSizeMinimum) + sngSymbolSizeMinimum
+                ' gets the maximum; when every value is the same, each symbol gets the maximum.
+                sngSymbolSize = If(dblDataValue1Maximum > dblDataValue1Minimum, (dblDataValue3 - dblDataValue1Minimum) / (dblDataValue1Maximum - dblDataValue1Minimum), 1) * (sngSymbolSizeMaximum - sngSymbolSizeMinimum) + sngSymbolSizeMinimum
 
                 'output symbol
                 Select Case cboSymbol.SelectedIndex
@@ -644,10 +647,10 @@ Partial Public Class frmMain
                 For i = 1 To UBound(dblSymbolArray, 2)
                     ' Symbol arrays are 1-based in their second dimension. Row 1 is longitude and
                     ' row 2 is latitude, written to six decimals.
-                    strCoordinates += dblSymbolArray(1, i).ToString("###0.000000") & "," & dblSymbolArray(2, i).ToString("###0.000000") & "," & strAltitude & " "
+                    strCoordinates += dblSymbolArray(1, i).ToString("###0.000000", CultureInfo.InvariantCulture) & "," & dblSymbolArray(2, i).ToString("###0.000000", CultureInfo.InvariantCulture) & "," & strAltitude & " "
                 Next
                 'need to close polygon
-                strCoordinates += dblSymbolArray(1, 1).ToString("###0.000000") & "," & dblSymbolArray(2, 1).ToString("###0.000000") & "," & strAltitude & " "
+                strCoordinates += dblSymbolArray(1, 1).ToString("###0.000000", CultureInfo.InvariantCulture) & "," & dblSymbolArray(2, 1).ToString("###0.000000", CultureInfo.InvariantCulture) & "," & strAltitude & " "
                 ' Removes the trailing space after the closing vertex.
                 strCoordinates = strCoordinates.TrimEnd
                 nodeSymbol = CreateNode(docKml, nodePlacemark, "Polygon")
@@ -681,9 +684,9 @@ Partial Public Class frmMain
 
             ' The view looks straight down on the centre of the kept points.
             nodeLookAt = CreateNode(docKml, nodeKml, "LookAt")
-            CreateElement(docKml, nodeLookAt, "longitude", dblPlotLonCenter.ToString)
-            CreateElement(docKml, nodeLookAt, "latitude", dblPlotLatCenter.ToString)
-            CreateElement(docKml, nodeLookAt, "range", dblPlotZRange.ToString)
+            CreateElement(docKml, nodeLookAt, "longitude", dblPlotLonCenter.ToString(CultureInfo.InvariantCulture))
+            CreateElement(docKml, nodeLookAt, "latitude", dblPlotLatCenter.ToString(CultureInfo.InvariantCulture))
+            CreateElement(docKml, nodeLookAt, "range", dblPlotZRange.ToString(CultureInfo.InvariantCulture))
             CreateElement(docKml, nodeLookAt, "tilt", "0")
             CreateElement(docKml, nodeLookAt, "heading", "0")
 
@@ -701,6 +704,8 @@ Partial Public Class frmMain
         Catch ex As Exception
             ' Any failure while reading, evaluating or writing ends here with the exception
             ' message, and no plot is produced.
+            sbpStatus.Text = ""
+            CursorDefault()
             MessageBox.Show("Error creating plot." & vbCrLf & vbCrLf & ex.Message, m_strTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub

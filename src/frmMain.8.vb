@@ -81,8 +81,8 @@ Partial Public Class frmMain
 
             ' KML colours are written as aabbggrr hex, so this byte becomes the alpha in front of
             ' white ("ffffff"), which leaves the image's own colours untinted. The percentage maps
-            ' onto 0–255: 100 gives 255 ("FF") and 50 gives 127 ("7F").
-            strOpacity = Hex(CByte((nudImageOpacity.Value / 100) * 256 - 1))
+            ' onto 0–255: 100 gives 255 ("FF"), 50 gives 127 ("7F") and 0 gives 0.
+            strOpacity = Hex(CByte(Math.Max((nudImageOpacity.Value / 100) * 256 - 1, 0)))
             ' Hex drops leading zeros, so values below 16 are padded to keep the alpha two digits
             ' long, e.g. "F" becomes "0F".
             If (strOpacity.Length() < 2) Then strOpacity = "0" + strOpacity
@@ -110,12 +110,12 @@ Partial Public Class frmMain
             CreateElement(newDoc, objIconNode, "href", strImage)
             objBoxNode = CreateNode(newDoc, objOverlayNode, "LatLonBox")
             ' The control value is negated before writing, because KML measures LatLonBox rotation
-            ' anticlockwise.
-            CreateElement(newDoc, objBoxNode, "rotation", (-nudImageRotation.Value).ToString)
-            CreateElement(newDoc, objBoxNode, "west", txtImageWest.Text)
-            CreateElement(newDoc, objBoxNode, "east", txtImageEast.Text)
-            CreateElement(newDoc, objBoxNode, "south", txtImageSouth.Text)
-            CreateElement(newDoc, objBoxNode, "north", txtImageNorth.Text)
+            ' anticlockwise. KML numbers take a point as the decimal separator.
+            CreateElement(newDoc, objBoxNode, "rotation", (-nudImageRotation.Value).ToString(CultureInfo.InvariantCulture))
+            CreateElement(newDoc, objBoxNode, "west", CDbl(txtImageWest.Text).ToString(CultureInfo.InvariantCulture))
+            CreateElement(newDoc, objBoxNode, "east", CDbl(txtImageEast.Text).ToString(CultureInfo.InvariantCulture))
+            CreateElement(newDoc, objBoxNode, "south", CDbl(txtImageSouth.Text).ToString(CultureInfo.InvariantCulture))
+            CreateElement(newDoc, objBoxNode, "north", CDbl(txtImageNorth.Text).ToString(CultureInfo.InvariantCulture))
 
             ' An empty path sends the document to the viewer. Otherwise the same document is
             ' written to that file.
@@ -129,6 +129,8 @@ Partial Public Class frmMain
             sbMain.Refresh()
             Call CursorDefault()
         Catch ex As Exception
+            sbpStatus.Text = ""
+            Call CursorDefault()
             MessageBox.Show("Error creating plot." & vbCrLf & vbCrLf & ex.Message, m_strTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
@@ -275,7 +277,7 @@ Partial Public Class frmMain
                             ' The equation was upper-cased above so the X placeholder matches
                             ' whichever case the user typed. Each X is replaced by this point's
                             ' value before evaluation.
-                            strEquation = strKmlEquationZ.Replace("X", dblZ1.ToString)
+                            strEquation = strKmlEquationZ.Replace("X", "(" & dblZ1.ToString & ")")
                             dblZ1 = mcEquation.evaluate(strEquation)
                         End If
                         ' The threshold filters only when Z values are in use; otherwise every row
@@ -293,7 +295,7 @@ Partial Public Class frmMain
                                 ' in scientific notation, e.g. 1234.5 becomes "1.23E+03".
                                 strLabels(intCount) = dblZ1.ToString("0.00E+00")
                             Else
-                                strLabels(intCount) = (.GetData(j, intLabelColumn)).ToString.Trim
+                                strLabels(intCount) = Convert.ToString(.GetData(j, intLabelColumn)).Trim
                             End If
                             ' The first accepted point seeds the bounds so the zero defaults never
                             ' widen the extent.
@@ -398,11 +400,12 @@ Partial Public Class frmMain
                 CreateElement(newDoc, objPolyStyleNode, "fill", "1")
 
                 If (blnDataZ) Then
-                    strCoordString = dblLon2.ToString & "," & dblLat2.ToString & "," & dblZ2.ToString & " " & dblLon1.ToString & "," & dblLat1.ToString & "," & dblZ1.ToString
+                    strCoordString = dblLon2.ToString(CultureInfo.InvariantCulture) & "," & dblLat2.ToString(CultureInfo.InvariantCulture) & "," & dblZ2.ToString(CultureInfo.InvariantCulture) & " " & dblLon1.ToString(CultureInfo.InvariantCulture) & "," & dblLat1.ToString(CultureInfo.InvariantCulture) & "," & dblZ1.ToString(CultureInfo.InvariantCulture)
                 Else
                     ' KML coordinates are lon,lat,alt tuples separated by spaces. The origin comes
-                    ' first and the data point second, giving a two-point line.
-                    strCoordString = dblLon2.ToString & "," & dblLat2.ToString & "," & strZ & " " & dblLon1.ToString & "," & dblLat1.ToString & "," & strZ
+                    ' first and the data point second, giving a two-point line. KML numbers take a
+                    ' point as the decimal separator.
+                    strCoordString = dblLon2.ToString(CultureInfo.InvariantCulture) & "," & dblLat2.ToString(CultureInfo.InvariantCulture) & "," & strZ & " " & dblLon1.ToString(CultureInfo.InvariantCulture) & "," & dblLat1.ToString(CultureInfo.InvariantCulture) & "," & strZ
                 End If
 
                 objLineNode = CreateNode(newDoc, objPlacemarkNode, "LineString")
@@ -430,9 +433,9 @@ Partial Public Class frmMain
 
             ' Tilt 0 with heading 0 looks straight down with north up.
             objLookAtNode = CreateNode(newDoc, objFolderNode, "LookAt")
-            CreateElement(newDoc, objLookAtNode, "longitude", sngLon.ToString)
-            CreateElement(newDoc, objLookAtNode, "latitude", sngLat.ToString)
-            CreateElement(newDoc, objLookAtNode, "range", sngZoom.ToString)
+            CreateElement(newDoc, objLookAtNode, "longitude", sngLon.ToString(CultureInfo.InvariantCulture))
+            CreateElement(newDoc, objLookAtNode, "latitude", sngLat.ToString(CultureInfo.InvariantCulture))
+            CreateElement(newDoc, objLookAtNode, "range", sngZoom.ToString(CultureInfo.InvariantCulture))
             CreateElement(newDoc, objLookAtNode, "tilt", "0")
             CreateElement(newDoc, objLookAtNode, "heading", "0")
 
@@ -446,6 +449,8 @@ Partial Public Class frmMain
             sbMain.Refresh()
             Call CursorDefault()
         Catch ex As Exception
+            sbpStatus.Text = ""
+            Call CursorDefault()
             MessageBox.Show("Error creating plot." & vbCrLf & vbCrLf & ex.Message, m_strTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
@@ -542,12 +547,17 @@ Partial Public Class frmMain
             objFont = New Font("Arial", 8)
             ' Labels sit in the lower half of the image, starting at y = 40 − 17 = 23.
             objGraphics.DrawString(sngValue(j).ToString("0.00E+00"), objFont, objPen, X + 7, intImageHeight - 17)
+            objBrush.Dispose()
+            objPen.Dispose()
+            objFont.Dispose()
         Next j
         ' m_strCache is joined without a separator, so it must already end with one. The name
         ' comes from day, hour, minute and second, so two legends made in the same second share a
         ' name and the later one overwrites the earlier.
         strFile = m_strCache & Now.ToString("ddHHmmss") & ".tif"
         objBitmap.Save(strFile, System.Drawing.Imaging.ImageFormat.Tiff)
+        objGraphics.Dispose()
+        objBitmap.Dispose()
         Return strFile
     End Function
 

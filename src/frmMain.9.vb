@@ -136,14 +136,14 @@ Partial Public Class frmMain
                 '***CODE to get start and end tile x and y and then loop through and calculate
                 'real x and y
                 bolArea = False
-                ' The area lookup gets up to five tries; exceptions are swallowed and only bolArea
-                ' records success.
+                ' The area lookup gets up to five tries; the first four failures are swallowed, and
+                ' the fifth goes to the error message below.
                 For intAttempts = 1 To 5
                     Try
                         BBox = terraservice.GetAreaFromPt(LonLatCenter, intTheme, Scale, intWidth, intHeight)
                         bolArea = True
                         Exit For
-                    Catch
+                    Catch When intAttempts < 5
                     End Try
                 Next
 
@@ -233,12 +233,14 @@ Partial Public Class frmMain
                 ' shown image always has a saved file behind it.
                 If Not DownloadImage Or Not File.Exists(strFileName) Then
                     picImage.Image = Nothing
+                    bmp.Dispose()
                 End If
             End If
 
 
             CursorDefault()
         Catch ex As Exception
+            If Not IsNothing(g) Then g.Dispose()
             CursorDefault()
             MessageBox.Show("Error creating map." & ControlChars.Cr & ex.Message & ControlChars.Cr & ex.StackTrace, m_strTitle, MessageBoxButtons.OK, MessageBoxIcon.Stop)
         End Try
@@ -305,9 +307,8 @@ Partial Public Class frmMain
         Dim strG As String
         Dim strR As String
 
-        ' Opacity 1 gives 255 and 0.5 gives 127. Opacity 0 gives -1, which CByte rejects, so
-        ' opacity must be above 0 and at most 1.
-        intA = CByte(sngOpacity * 256 - 1)
+        ' Opacity 1 gives 255, 0.5 gives 127 and 0 gives 0; opacity must be at most 1.
+        intA = CByte(Math.Max(sngOpacity * 256 - 1, 0))
         strA = Hex(intA)
         strB = Hex(clr.B)
         strG = Hex(clr.G)
@@ -538,7 +539,7 @@ Partial Public Class frmMain
             ' level are skipped.
             For intIndex = 1 To cboContourLevels.SelectedIndex + 1
                 With grdContourLevels
-                    If (.GetData(intIndex, 1).ToString.Trim <> "") Then
+                    If (Convert.ToString(.GetData(intIndex, 1)).Trim <> "") Then
                         sngLevel = CSng(.GetData(intIndex, 1).ToString)
                         cellStyle = .Styles.Add("ContourColor-" & intIndex.ToString)
                         cellStyle = .GetCellStyle(intIndex, 2)

@@ -36,7 +36,7 @@ Public Class frmTransform
                 strData = Convert.ToString(.GetData(intRow, intCol)).Trim
                 If IsNumeric(strData) Then
                     dblData = CDbl(strData)
-                    strCurEquation = strNewEquation.Replace("X", dblData.ToString)
+                    strCurEquation = strNewEquation.Replace("X", "(" & dblData.ToString & ")")
                     dblData = objCalc.evaluate(strCurEquation)
                     .SetData(intRow, intCol, dblData.ToString)
                 End If

@@ -16,7 +16,11 @@ Public Class DataTests
         Dim strPrn = Path.Combine(WorkDir, "space.prn"), strBln = Path.Combine(WorkDir, "outline.bln")
         File.WriteAllLines(strTxt, {"Site" & vbTab & "X" & vbTab & "Y" & vbTab & "Z", "s1" & vbTab & "-120" & vbTab & "35" & vbTab & "7", "s2" & vbTab & "-119" & vbTab & "36" & vbTab & "8"})
         File.WriteAllLines(strCsv, {"500,-120,35,7", "600,-119,36,8"})
-        File.WriteAllLines(strPrn, {"-120 35 7", "-119 36 8"})
+        ' Aligned columns: leading and repeated spaces.
+        File.WriteAllLines(strPrn, {"-120 35 7", "  -119   36   8"})
+        ' A title line with fewer fields than the data is no header.
+        Dim strTitled = Path.Combine(WorkDir, "titled.csv")
+        File.WriteAllLines(strTitled, {"Survey 2026", "-120,35,7", "-119,36,8"})
         File.WriteAllLines(strBln, {"3 1", "-120 35", "-119 36", "-120 35"})
         Using frm = Open(strTxt)
             Assert.Equal({"X", "Y", "Z"}, {1, 2, 3}.Select(Function(i) frm.grdDataColumns.GetData(i, 1)))
@@ -33,9 +37,15 @@ Public Class DataTests
             Assert.Equal(3, frm.grdData.Rows.Count)
             Assert.Equal("8", frm.grdData.GetData(2, 3))
         End Using
+        Using frm = Open(strTitled)
+            Assert.Equal(3, frm.grdData.Rows.Count)
+            Assert.Equal("A", frm.grdData.GetData(0, 1))
+        End Using
         Using frm = Open(strBln)
             Assert.Equal(4, frm.grdData.Rows.Count)
             Assert.Equal("36", frm.grdData.GetData(2, 2))
+            Assert.Equal("-120", frm.txtImageWest.Text)
+            Assert.Equal("36", frm.txtImageNorth.Text)
         End Using
     End Sub
 
@@ -58,6 +68,13 @@ Public Class DataTests
             Assert.Equal({"10.00000", "40.00000", "0"}, {1, 2, 3}.Select(Function(i) frm.grdData.GetData(1, i)))
             Assert.Equal({"10.00000", "40.00250", "3"}, {1, 2, 3}.Select(Function(i) frm.grdData.GetData(2, i)))
             Assert.Equal("41.00000", frm.grdData.GetData(401, 2))
+        End Using
+        ' The same tile with its origin at 40 degrees south.
+        bytes(19) = AscW("S"c)
+        File.WriteAllBytes(strFile, bytes)
+        Using frm = Open(strFile)
+            Assert.Equal("-40.00000", frm.grdData.GetData(1, 2))
+            Assert.Equal("-39.00000", frm.grdData.GetData(401, 2))
         End Using
     End Sub
 
@@ -87,6 +104,15 @@ Public Class DataTests
                 Assert.True(strPoints.All(Function(p) Double.Parse(p.Split(","c)(0)) >= Double.Parse(level("value").InnerText) - 0.000001))
             Next
         Next
+        ' Where the decimal separator is a comma, coordinates still take a point.
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            doc = objContour.ContourData(dblRaw)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Contains("0.6,", doc.GetElementsByTagName("coordinates")(0).InnerText)
     End Sub
 
     <Fact>
@@ -96,15 +122,18 @@ Public Class DataTests
         Using frm = OpenMain(), dlg As New DialogAnswerer(strFile)
             frm.cboPlotType.SelectedIndex = 1
             frm.cboContourLevelType.SelectedIndex = 1
-            frm.cboContourLevels.SelectedIndex = 1
+            ' Three rows counted, the third empty (null): it is skipped.
+            frm.cboContourLevels.SelectedIndex = 2
             frm.grdContourLevels.SetData(1, 1, "100.5")
             frm.grdContourLevels.SetData(2, 1, "200")
+            frm.grdContourLevels.SetData(3, 1, Nothing)
             For intRow = 1 To 2
                 Dim style = frm.grdContourLevels.Styles.Add("ContourColor-" & intRow)
                 style.BackColor = Drawing.Color.FromArgb(intRow, 128, 255)
                 frm.grdContourLevels.SetCellStyle(intRow, 2, style)
             Next
             frm.btnSaveLevels.PerformClick()
+            Assert.Empty(dlg.Messages)
         End Using
         Assert.Equal({"ColorMap 1 1", "       100.5   1 128 255", "         200   2 128 255"}, File.ReadAllLines(strFile))
         Using frm = OpenMain(), dlg As New DialogAnswerer(strFile)

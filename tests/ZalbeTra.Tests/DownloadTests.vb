@@ -54,6 +54,12 @@ Public Class DownloadTests
                     SyncLock calls
                         Assert.Equal({"GetAreaFromPt answered"}, calls)
                     End SyncLock
+                    ' With no service at the address, the failure is reported.
+                    free.Start()
+                    ZalbeTra.My.MySettings.Default("ZalbeTra_com_terraserver_usa_TerraService") = "http://127.0.0.1:" & CType(free.LocalEndpoint, Net.IPEndPoint).Port & "/TerraService.asmx"
+                    free.Stop()
+                    CallPrivate(frm, "DownloadImage")
+                    Assert.StartsWith("Error creating map.", Assert.Single(dlg.Messages))
                 End Using
             Finally
                 server.Kill()

@@ -34,6 +34,8 @@ Public Class GoogleEarthTests
     <Fact>
     Public Sub FlyoverFollowsTheTrackAndStopsAtItsEnd()
         Using frm = OpenMain(), frmF As New ZalbeTra.frmFlyover()
+            ' A grid of only two columns, as a two-column file gives.
+            CallPrivate(frm, "NewData", 3, 2)
             ' North about 1112 m, then east about 852 m.
             Dim track = {{"10", "40"}, {"10", "40.01"}, {"10.01", "40.01"}}
             For i As Integer = 0 To 2
@@ -54,7 +56,7 @@ Public Class GoogleEarthTests
             ' 500 m north of the start: 500 / 6367000 rad is 0.0045 degrees.
             Assert.Contains("Latitude = 40.00450 °", frmF.rtfStatus.Text)
             Assert.Contains("Heading = 0.00 °", frmF.rtfStatus.Text)
-            Assert.Contains("Distance = 1000 meters", frmF.rtfStatus.Text)
+            Assert.Contains("Distance = 500 meters", frmF.rtfStatus.Text)
             tick()
             tick()
             ' The fourth tick passes the corner and follows the second segment's bearing, east.
@@ -64,6 +66,7 @@ Public Class GoogleEarthTests
             Assert.Contains("Longitude = 10.01000 °", frmF.rtfStatus.Text)
             Assert.False(frmF.tmrFlyover.Enabled)
             Assert.True(frmF.cmdStart.Enabled)
+            Assert.False(frmF.cmdResume.Enabled)
         End Using
     End Sub
 End Class

@@ -64,22 +64,35 @@ Public Class GridTests
     Public Sub EditMenuCutsCopiesPastesAndDeletes()
         Using frm = OpenMain()
             frm.tabPlot.SelectedTab = frm.tpgData
-            Fill(frm, {New String() {"1", "2"}, New String() {"3", "4"}})
+            ' An empty (null) cell is copied as an empty field.
+            Fill(frm, {New String() {"1", "2"}, New String() {Nothing, "4"}})
             frm.grdData.Select(1, 1, 2, 2)
             frm.miEditCopy.PerformClick()
             frm.grdData.Select(5, 3, 5, 3)
             frm.miEditPaste.PerformClick()
-            Assert.Equal("1", frm.grdData.GetData(5, 3).ToString.Trim)
+            Assert.Equal("1", frm.grdData.GetData(5, 3))
             Assert.Equal("2", frm.grdData.GetData(5, 4))
             Assert.Equal("4", frm.grdData.GetData(6, 4))
             Assert.Equal("", frm.grdData.GetData(7, 3))
 
-            frm.grdData.Select(1, 1, 1, 2)
+            frm.grdData.Select(1, 1, 2, 2)
             frm.miEditCut.PerformClick()
             Assert.Equal("", frm.grdData.GetData(1, 2))
             frm.grdData.Select(10, 1, 10, 1)
             frm.miEditPaste.PerformClick()
+            Assert.Equal("1", frm.grdData.GetData(10, 1))
             Assert.Equal("2", frm.grdData.GetData(10, 2))
+            Assert.Equal("4", frm.grdData.GetData(11, 2))
+
+            ' One cell copied here fills a selected block; a block copied elsewhere afterwards keeps its shape.
+            frm.grdData.Select(10, 1, 10, 1)
+            frm.miEditCopy.PerformClick()
+            frm.grdData.Select(20, 1, 21, 2)
+            frm.miEditPaste.PerformClick()
+            Assert.Equal("1", frm.grdData.GetData(21, 2))
+            Clipboard.SetText("7" & vbTab & "8" & vbCrLf & "9" & vbTab & "10")
+            frm.miEditPaste.PerformClick()
+            Assert.Equal({"7", "8", "9", "10"}, {frm.grdData.GetData(20, 1), frm.grdData.GetData(20, 2), frm.grdData.GetData(21, 1), frm.grdData.GetData(21, 2)})
 
             frm.miEditSelectAll.PerformClick()
             frm.miEditDelete.PerformClick()

@@ -105,21 +105,33 @@ Public Class PlotTests
 
     <Fact>
     Public Sub Trajectory3DJoinsThePointsWithHeights()
-        Using frm = OpenWithData()
-            frm.cboTrajectoryVariation.SelectedIndex = 1
-            frm.cboPlotType.SelectedIndex = 2
-            Dim doc = Plot(frm, 2, "PlotGoogleTrajectory")
-            Dim strPoints = Texts(doc, "//k:LineString/k:coordinates")(0).Split(" "c)
-            Assert.Equal(9, strPoints.Length)
-            Assert.Equal("12,42,5", strPoints(8))
-        End Using
+        ' Where the decimal separator is a comma, as typed in the grid, the KML still takes a point.
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Using frm = OpenWithData()
+                frm.grdData.SetData(9, 3, "5,5")
+                frm.cboTrajectoryVariation.SelectedIndex = 1
+                frm.cboPlotType.SelectedIndex = 2
+                Dim doc = Plot(frm, 2, "PlotGoogleTrajectory")
+                Dim strPoints = Texts(doc, "//k:LineString/k:coordinates")(0).Split(" "c)
+                Assert.Equal(9, strPoints.Length)
+                Assert.Equal("12,42,5.5", strPoints(8))
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     <Fact>
     Public Sub GraduatedSymbolsScaleWithTheValue()
-        Using frm = OpenWithData()
+        Using frm = OpenWithData(), dlg As New DialogAnswerer()
             frm.cboSymbol.SelectedIndex = 1
+            ' An empty (null) label cell gives an empty name.
+            frm.cboDataLabels.SelectedIndex = 4
+            frm.grdData.SetData(1, 4, Nothing)
             Dim doc = Plot(frm, 3, "PlotGoogleSymbol")
+            Assert.Equal({"", "P2"}, Texts(doc, "//k:Placemark/k:name").Take(2))
             Dim strRings = Texts(doc, "//k:Polygon//k:coordinates")
             Assert.Equal(9, strRings.Length)
             Dim lat = Function(strRing As String) Double.Parse(strRing.Split(" "c)(0).Split(","c)(1))
@@ -127,6 +139,12 @@ Public Class PlotTests
             Assert.Equal(40 - 0.05, lat(strRings(0)), 4)
             Assert.Equal(42 - 0.2, lat(strRings(8)), 4)
             Assert.Equal(4, strRings(0).Split(" "c).Distinct().Count())
+            ' When only one record is kept, its symbol takes the maximum size.
+            frm.chkDataIgnore.Checked = True
+            frm.txtDataIgnore.Text = "4"
+            doc = Plot(frm, 3, "PlotGoogleSymbol")
+            Assert.Equal(42 - 0.2, lat(Texts(doc, "//k:Polygon//k:coordinates")(0)), 4)
+            Assert.Empty(dlg.Messages)
         End Using
     End Sub
 
@@ -147,10 +165,14 @@ Public Class PlotTests
 
     <Fact>
     Public Sub SpiderDrawsLinesFromTheOriginWithDistances()
-        Using frm = OpenWithData()
+        Using frm = OpenWithData(), dlg As New DialogAnswerer()
             frm.txtSpiderLon.Text = "11"
             frm.txtSpiderLat.Text = "41"
+            frm.cboPlotType.SelectedIndex = 5
+            frm.cboDataLabels.SelectedIndex = 4
+            frm.grdData.SetData(1, 4, Nothing)
             Dim doc = Plot(frm, 5, "PlotGoogleSpider")
+            Assert.Equal({"", "P2"}, Texts(doc, "//k:Placemark/k:name").Take(2))
             Assert.Equal(9, Texts(doc, "//k:LineString/k:coordinates").Count(Function(c) c.StartsWith("11,41,0 ")))
             Assert.Contains("Distance = 139.601 km", Texts(doc, "//k:Placemark/k:description")(0))
         End Using

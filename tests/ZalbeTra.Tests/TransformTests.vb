@@ -16,6 +16,12 @@ Public Class TransformTests
             Assert.Equal((-3.5 + 50 - 0.35).ToString, frm.grdData.GetData(2, 2))
             Assert.Equal("n/a", frm.grdData.GetData(3, 2))
             Assert.Equal("100", frm.grdData.GetData(1, 1))
+            ' A negative value is raised as a whole: (-2)^2.
+            frm.grdData.SetData(2, 1, "-2")
+            frmT.cboDataColumn.SelectedIndex = 0
+            frmT.txtEquation.Text = "x^2"
+            frmT.cmdTransform.PerformClick()
+            Assert.Equal("4", frm.grdData.GetData(2, 1))
         End Using
     End Sub
 
