@@ -155,14 +155,16 @@ Public Class DataFile
 
                 For intStr = 1 To intNumOfLong Step intStep
 
-                    brBinaryReader.BaseStream.Position = 1023 + (intZaehlerLine * _
+                    brBinaryReader.BaseStream.Position = 1022 + (intZaehlerLine * _
                                                          ((intNumOfLong + 6) * 2) + _
                                                          ((intStr - 1) * 2))
 
                     sngLong = sngDistMin + (CSng(((intStr - 1) * intLatInterval) _
                                 / 3600))
 
-                    intHight = brBinaryReader.ReadInt16
+                    ' Each height is two bytes, high byte first, in signed magnitude.
+                    intHight = brBinaryReader.ReadByte * 256 + brBinaryReader.ReadByte
+                    If intHight > 32767 Then intHight = 32768 - intHight
                     ' Heights below -418 are stored as 0.
                     If intHight < -418 Then intHight = 0
 

@@ -62,9 +62,13 @@ Public Class DataTests
                 bytes(3428 + intLine * 2414 + 8 + intPoint * 2 + 1) = CByte(10 * intLine + intPoint Mod 7)
             Next
         Next
+        ' The seventh point 300 m high (&H012C), the eighth 255 m, the tenth 5 m below sea level (signed magnitude).
+        bytes(3428 + 8 + 12) = 1 : bytes(3428 + 8 + 13) = &H2C : bytes(3428 + 8 + 15) = 255
+        bytes(3428 + 8 + 18) = &H80 : bytes(3428 + 8 + 19) = 5
         File.WriteAllBytes(strFile, bytes)
         Using frm = Open(strFile)
             Assert.Equal(402, frm.grdData.Rows.Count)
+            Assert.Equal({"300", "-5"}, {3, 4}.Select(Function(i) frm.grdData.GetData(i, 3)))
             Assert.Equal({"10.00000", "40.00000", "0"}, {1, 2, 3}.Select(Function(i) frm.grdData.GetData(1, i)))
             Assert.Equal({"10.00000", "40.00250", "3"}, {1, 2, 3}.Select(Function(i) frm.grdData.GetData(2, i)))
             Assert.Equal("41.00000", frm.grdData.GetData(401, 2))
