@@ -512,19 +512,18 @@ Public Class DataFile
             Else
                 ' default is space if nothing found
                 charSeparator = " "c
-                ' if separator is set to space, then remove embedded doublespace
-                strLine = strLine.Trim
-                ' This happens only in the auto-detected space case: "1   2" splits into "1" and
-                ' "2".
-                While strLine Like "*  *"
-                    strLine = Replace(strLine, "  ", " ")
-                End While
             End If
         Else
             ' delimiter given as parameter. Set the separator to the first character
             charSeparator = CChar(strDelimiter)
-            ' A space delimiter trims the line and collapses runs of spaces, as a guessed one does.
-            If charSeparator = " "c Then strLine = String.Join(" ", strLine.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries))
+        End If
+        If charSeparator = " "c Then
+            ' if separator is set to space, then remove embedded doublespace
+            strLine = strLine.Trim
+            ' This happens for a guessed or a given space: "1   2" splits into "1" and "2".
+            While strLine Like "*  *"
+                strLine = Replace(strLine, "  ", " ")
+            End While
         End If
         ' start by extracting the easy case
         If strLine.IndexOf(charQuote) < 0 Then
