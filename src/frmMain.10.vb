@@ -222,10 +222,11 @@ Partial Public Class frmMain
 
 				Case 5
 
-					l = 2
+					l = 3
 
 					.SetData(1, 0, "Longitude")
 					.SetData(2, 0, "Latitude")
+					.SetData(3, 0, "Variable")
 
 			End Select
 

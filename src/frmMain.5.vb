@@ -63,7 +63,7 @@ Partial Public Class frmMain
             For intRow = 1 To .Rows.Count - 1
                 ' Row 1 gets "A" (Chr(65)) and row 26 gets "Z" (Chr(90)), matching the letter
                 ' headers NewData puts on grdData columns.
-                .SetData(intRow, 1, Chr(intRow + 64).ToString)
+                .SetData(intRow, 0, Chr(intRow + 64).ToString)
             Next intRow
         End With
 

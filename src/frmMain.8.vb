@@ -234,6 +234,9 @@ Partial Public Class frmMain
                 ' Z.
                 intLonColumn = GetDataColumn(.GetData(1, 1).ToString)
                 intLatColumn = GetDataColumn(.GetData(2, 1).ToString)
+                ' Z is read when row 3 names a data column and the threshold, the equation or the
+                ' default (Z value) labels use it, so a plot labelled from a text column still runs.
+                blnDataZ = (GetDataColumn(.GetData(3, 1).ToString) < grdData.Cols.Count) And (chkDataIgnore.Checked Or chkEquation.Checked Or cboDataLabels.SelectedIndex = 0)
                 If (blnDataZ = True) Then
                     intZColumn = GetDataColumn(.GetData(3, 1).ToString)
                 End If

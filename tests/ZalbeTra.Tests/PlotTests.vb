@@ -175,6 +175,12 @@ Public Class PlotTests
             Assert.Equal({"", "P2"}, Texts(doc, "//k:Placemark/k:name").Take(2))
             Assert.Equal(9, Texts(doc, "//k:LineString/k:coordinates").Count(Function(c) c.StartsWith("11,41,0 ")))
             Assert.Contains("Distance = 139.601 km", Texts(doc, "//k:Placemark/k:description")(0))
+            ' Default labels and the threshold take the Variable column: values 1 to 5, those <= 3 dropped.
+            frm.cboDataLabels.SelectedIndex = 0
+            frm.chkDataIgnore.Checked = True
+            frm.txtDataIgnore.Text = "3"
+            doc = Plot(frm, 5, "PlotGoogleSpider")
+            Assert.Equal({"4.00E+00", "4.00E+00", "5.00E+00"}, Texts(doc, "//k:Placemark/k:name"))
         End Using
     End Sub
 
