@@ -24,7 +24,7 @@ Module Module1
         Dim i, j As Integer
         Dim intLastRow, intLastCol As Integer
         Dim intTempRow, intTempCol As Integer
-        Dim intSwap, intHold As Integer
+        Dim intHold As Integer
 
         intLastRow = grd.Row
         intLastCol = grd.Col
@@ -42,16 +42,14 @@ Module Module1
         ' and intTempRow the bottom, so the loops run forward.
         If intLastRow > intTempRow Then
             intHold = intLastRow
-            intSwap = intTempRow
-            intLastRow = intSwap
+            intLastRow = intTempRow
             intTempRow = intHold
         End If
 
         ' Same normalization for columns: intLastCol becomes the left edge.
         If intLastCol > intTempCol Then
             intHold = intLastCol
-            intSwap = intTempCol
-            intLastCol = intSwap
+            intLastCol = intTempCol
             intTempCol = intHold
         End If
 
@@ -98,7 +96,7 @@ Module Module1
         Dim i, j As Integer
         Dim intLastRow, intLastCol As Integer
         Dim intTempRow, intTempCol As Integer
-        Dim intSwap, intHold As Integer
+        Dim intHold As Integer
 
         intLastRow = grd.Row
         intLastCol = grd.Col
@@ -113,15 +111,13 @@ Module Module1
 
         If intLastRow > intTempRow Then
             intHold = intLastRow
-            intSwap = intTempRow
-            intLastRow = intSwap
+            intLastRow = intTempRow
             intTempRow = intHold
         End If
 
         If intLastCol > intTempCol Then
             intHold = intLastCol
-            intSwap = intTempCol
-            intLastCol = intSwap
+            intLastCol = intTempCol
             intTempCol = intHold
         End If
 
@@ -164,7 +160,7 @@ Module Module1
         Dim i, j As Integer
         Dim intLastRow, intLastCol As Integer
         Dim intTempRow, intTempCol As Integer
-        Dim intSwap, intHold As Integer
+        Dim intHold As Integer
 
         intLastRow = grd.Row
         intLastCol = grd.Col
@@ -173,15 +169,13 @@ Module Module1
 
         If intLastRow > intTempRow Then
             intHold = intLastRow
-            intSwap = intTempRow
-            intLastRow = intSwap
+            intLastRow = intTempRow
             intTempRow = intHold
         End If
 
         If intLastCol > intTempCol Then
             intHold = intLastCol
-            intSwap = intTempCol
-            intLastCol = intSwap
+            intLastCol = intTempCol
             intTempCol = intHold
         End If
 
@@ -245,7 +239,7 @@ Module Module1
         Dim i, j As Integer
         Dim intLastRow, intLastCol As Integer
         Dim intTempRow, intTempCol As Integer
-        Dim intSwap, intHold As Integer
+        Dim intHold As Integer
 
         intLastRow = grd.Row
         intLastCol = grd.Col
@@ -254,15 +248,13 @@ Module Module1
 
         If intLastRow > intTempRow Then
             intHold = intLastRow
-            intSwap = intTempRow
-            intLastRow = intSwap
+            intLastRow = intTempRow
             intTempRow = intHold
         End If
 
         If intLastCol > intTempCol Then
             intHold = intLastCol
-            intSwap = intTempCol
-            intLastCol = intSwap
+            intLastCol = intTempCol
             intTempCol = intHold
         End If
 
