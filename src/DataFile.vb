@@ -93,7 +93,7 @@ Public Class DataFile
         ' Output:   String(,):Datapoints as 2-dimensional string array
         ' --------------------------------------------------------------------------------
 
-        Dim intHight As Integer
+        Dim intHeight As Integer
         Dim dblXMin, dblYMin As Double
         Dim intLongInterval, intLatInterval As Integer
         Dim intNumOfLong, intNumOfLat As Integer
@@ -163,10 +163,10 @@ Public Class DataFile
                                 / 3600))
 
                     ' Each height is two bytes, high byte first, in signed magnitude.
-                    intHight = brBinaryReader.ReadByte * 256 + brBinaryReader.ReadByte
-                    If intHight > 32767 Then intHight = 32768 - intHight
+                    intHeight = brBinaryReader.ReadByte * 256 + brBinaryReader.ReadByte
+                    If intHeight > 32767 Then intHeight = 32768 - intHeight
                     ' Heights below -418 are stored as 0.
-                    If intHight < -418 Then intHight = 0
+                    If intHeight < -418 Then intHeight = 0
 
                     intZaehlerCol = intZaehlerCol + 1
 
@@ -174,7 +174,7 @@ Public Class DataFile
                     ' separator follows the system settings.
                     strData1(1, intZaehlerCol) = sngLat.ToString("###0.00000")
                     strData1(2, intZaehlerCol) = sngLong.ToString("###0.00000")
-                    strData1(3, intZaehlerCol) = intHight.ToString
+                    strData1(3, intZaehlerCol) = intHeight.ToString
 
                     If intZaehlerLine = 1 Then
                         ' Here DataX holds latitude and DataY holds longitude, whereas the text

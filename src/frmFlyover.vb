@@ -483,8 +483,8 @@ Public Class frmFlyover
         'Local variables
         Dim dblTiltRadians As Double
         Dim dblCorrectionAngle As Double
-        Dim dblCameraTravelDistanceI As Double
-        Dim dblCameraTravelDistanceII As Double
+        Dim dblCameraTravelDistance As Double
+        Dim dblCameraTravelAngle As Double
         Dim dblPhi2 As Double
         Dim dblLambda2 As Double
 
@@ -498,14 +498,14 @@ Public Class frmFlyover
         ' With the correction angle at 90° - tilt, the horizontal offset is Z·tan(tilt) and the
         ' slant range is Z/cos(tilt). A point at that range and tilt therefore sits Z above the
         ' current point. Example: Z 3000 m and tilt 60° give 5196 m ahead and a range of 6000 m.
-        dblCameraTravelDistanceI = sngZ / Math.Tan(dblCorrectionAngle)
+        dblCameraTravelDistance = sngZ / Math.Tan(dblCorrectionAngle)
         sngZ = sngZ / Math.Sin(dblCorrectionAngle)
         ' Arc length divided by the mean earth radius (6371000 m) gives the angular distance in
         ' radians. For example, 5196 m is about 0.000816 rad.
-        dblCameraTravelDistanceII = dblCameraTravelDistanceI / 6371000 'earth radius in meters
+        dblCameraTravelAngle = dblCameraTravelDistance / 6371000 'earth radius in meters
         'Destination point given distance and bearing on a sphere
-        dblPhi2 = Math.Asin(Math.Sin(dblLat) * Math.Cos(dblCameraTravelDistanceII) + Math.Cos(dblLat) * Math.Sin(dblCameraTravelDistanceII) * Math.Cos(sngHeading))
-        dblLambda2 = dblLon + Math.Atan2(Math.Sin(sngHeading) * Math.Sin(dblCameraTravelDistanceII) * Math.Cos(dblLat), Math.Cos(dblCameraTravelDistanceII) - Math.Sin(dblLat) * Math.Sin(dblPhi2))
+        dblPhi2 = Math.Asin(Math.Sin(dblLat) * Math.Cos(dblCameraTravelAngle) + Math.Cos(dblLat) * Math.Sin(dblCameraTravelAngle) * Math.Cos(sngHeading))
+        dblLambda2 = dblLon + Math.Atan2(Math.Sin(sngHeading) * Math.Sin(dblCameraTravelAngle) * Math.Cos(dblLat), Math.Cos(dblCameraTravelAngle) - Math.Sin(dblLat) * Math.Sin(dblPhi2))
 
         'Convert radians to degrees
         dblLon = dblLambda2 * 180 / Math.PI
